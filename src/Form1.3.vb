@@ -8,8 +8,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     '=========================检测和更新软件全局变量============
-    Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
-    Private Declare Function MakeSureDirectoryPathExists Lib "imagehlp.dll " (ByVal DirPath As String) As Long
 
     ''' <summary>
     ''' 音频格式短路径函数
@@ -32,7 +30,7 @@ Partial Public Class Form1
         Dim ExeFileName As String = Path.GetFileName(AppPath)
         Dim spInt As Long
         SysTempPath = Environ("temp")
-        spInt = InStrRev(AppPath, "\", , CompareMethod.Binary)
+        spInt = InStrRev(AppPath, Path.DirectorySeparatorChar, , CompareMethod.Binary)
         AppPath = Strings.Left(AppPath, CInt(spInt))
         CmbName.SelectedIndex = 0
         AppTitle = "DCPdfAudioExtractor"

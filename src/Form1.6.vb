@@ -11,12 +11,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' ShellExecute returns as soon as the converter is launched, so every call is followed by a
-    ''' loop that polls for the process to end.
-    ''' </summary>
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Long, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
-
-    ''' <summary>
     ''' Counts running processes whose WMI Description matches szExeFileName, ignoring case. With
     ''' start False it returns True at the first match. With start True it returns True only for
     ''' more than one match, so the calling instance itself is not counted. Any WMI error jumps to

@@ -76,28 +76,9 @@ Partial Public Class Form1
 ''' </summary>
 Private Safe0 As String = "-safe 0 "
 
-	''' <summary>
-	''' The ANSI call writes the short path into lpszShortPath in place, so the caller must pass a
-	''' string already padded to cchBuffer characters. It returns the length written, the size
-	''' needed when the buffer is too small, or zero on failure.
-	''' </summary>
-	Declare Function GetShortPathName Lib "kernel32" _
-		Alias "GetShortPathNameA" (ByVal lpszLongPath As String, _
-		ByVal lpszShortPath As String, ByVal cchBuffer As Int32) As Int32
 
-'*****************************************MakeSureDirectoryPathExists(ByVal MyPath2)********************************
-Private Declare Function MakeSureDirectoryPathExists Lib "imagehlp.dll " (ByVal DirPath As String) As Long
 
-'*****************************************PathFileExists(MyDrawPath)********************************
-Private Declare Function PathFileExists Lib "shlwapi" Alias "PathFileExistsA" (ByVal pszPath As String) As Long
 
-''' <summary>
-''' ShellExecute returns a value greater than 32 on success; 32 or less is an error code.
-''' </summary>
-Private Declare Function ShellExecute Lib "shell32.dll" _
-        Alias "ShellExecuteA" (ByVal hwnd As Long, _
-        ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, _
-        ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
 	''' <summary>
 	''' MoveFile fails rather than overwrite when lpNewFileName already exists; a nonzero return
 	''' means the move happened.
@@ -105,9 +86,6 @@ Private Declare Function ShellExecute Lib "shell32.dll" _
 	Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" _
 		(ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
 '******************************************************************
-	Private Declare Function URLDownloadToFile Lib "urlmon" Alias "URLDownloadToFileA" (ByVal pCaller As Integer, ByVal szURL As String, ByVal szFileName As String, ByVal dwReserved As Integer, ByVal lpfnCB As Integer) As Integer
-	'*****************************************************
-	Private Declare Function DeleteUrlCacheEntry Lib "wininet" Alias "DeleteUrlCacheEntryA" (ByVal lpszUrlName As String) As Integer
 	
 Private ServDllUrl As String
 Private LocDllFile As String
@@ -162,6 +140,13 @@ Private InRun As Boolean
 	
 Declare Function SetWindowPos Lib "user32" (ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
 Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+''' <summary>
+''' ShowWindow's nCmdShow: 0 hides the window, 5 shows it.
+''' </summary>
+Enum CmdShow
+    PARENT_控件_不可见 = 0
+    PARENT_控件_可见 = 5
+End Enum
 Private Declare Function ShowCursor Lib "user32" (ByVal bShow As Integer) As Integer
 Private Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
 ''' <summary>
