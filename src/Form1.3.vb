@@ -318,7 +318,7 @@ Partial Public Class Form1
     Private Function GenAndRecogQRCode(sPicOrText As String, ByRef PreFile As String, Optional CreateQR As Boolean = False, Optional SaveQRFile As String = "") As String
         Dim decoder As New QRCodeDecoder
         On Error Resume Next
-        Dim sbitmap As New Bitmap(sPicOrText)
+        Dim sbitmap As New Bitmap(Path.GetFullPath(sPicOrText))
         If Err.Number <> 0 Then Exit Function
         Dim sw As Integer = sbitmap.Width
         Dim sh As Integer = sbitmap.Height

@@ -39,7 +39,7 @@ Partial Public Class Form1
             sVersion = ""
             Dim iPointer As Integer = 0
 
-            iPointer = InStrRev(d, "\")
+            iPointer = InStrRev(d, Path.DirectorySeparatorChar)
             sVersion = Mid(d, iPointer + 1)
 
             ' Once this runs, any later runtime error in the function skips to the next statement

@@ -210,7 +210,7 @@ NxtImg:             If CmbType.SelectedIndex = 0 Then
                     End If : If Err.Number = 61 Then GoTo NxtImg
                     On Error Resume Next : Kill(mpic)
                     If ChFilter.Checked Or ChFilterQR.Checked Then
-                        Dim myP As Bitmap = New Bitmap(fname) : Dim mWidth As Long = myP.Width, mHeight As Long = myP.Height
+                        Dim myP As Bitmap = New Bitmap(Path.GetFullPath(fname)) : Dim mWidth As Long = myP.Width, mHeight As Long = myP.Height
                         If mWidth <= 40 And mHeight <= 40 Then
                             myP.Dispose() : myP = Nothing
                             On Error Resume Next : Kill(fname) : Timer += 1

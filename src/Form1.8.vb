@@ -70,7 +70,7 @@ Partial Public Class Form1
             End If
             On Error Resume Next
             PdfFile = ListBox1.Items(ListBox1.SelectedIndex)
-            Dim ZCD As Integer = InStrRev(PdfFile, "\")
+            Dim ZCD As Integer = InStrRev(PdfFile, IO.Path.DirectorySeparatorChar)
             PdfName = Mid(PdfFile, ZCD + 1)
             ZCD = InStrRev(PdfName, ".")
             PdfName = Strings.Left(PdfName, ZCD - 1)

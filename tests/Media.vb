@@ -1,0 +1,53 @@
+' Makes the tests' media with Debian's ffmpeg and System.Drawing, and measures what comes out.
+Imports ZXing
+
+Module Media
+    Function Run(program As String, arguments As String) As String
+        Dim started = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output = started.StandardOutput.ReadToEnd()
+        started.WaitForExit()
+        Return output
+    End Function
+
+    ''' <summary>A mono mp3 tone of the given length, made in the work folder.</summary>
+    Function Clip(name As String, seconds As Double, Optional frequency As Integer = 440) As String
+        Dim file = Path.Combine(Work, name)
+        Run("ffmpeg", "-v error -f lavfi -i sine=frequency=" & frequency & ":duration=" & seconds & " -ar 44100 -ac 1 -c:a libmp3lame -b:a 32k -y """ & file & """")
+        Return file
+    End Function
+
+    ''' <summary>A small mp4 video of the given length, made in the work folder.</summary>
+    Function Video(name As String, seconds As Double) As String
+        Dim file = Path.Combine(Work, name)
+        Run("ffmpeg", "-v error -f lavfi -i testsrc=size=64x48:rate=10:duration=" & seconds & " -c:v mpeg4 -y """ & file & """")
+        Return file
+    End Function
+
+    Function Duration(file As String) As Double
+        Return Val(Run("ffprobe", "-v error -show_entries format=duration -of csv=p=0 """ & file & """"))
+    End Function
+
+    ''' <summary>A picture of four colored quarters.</summary>
+    Function Picture(width As Integer, height As Integer) As Bitmap
+        Dim image As New Bitmap(width, height)
+        For x = 0 To width - 1
+            For y = 0 To height - 1
+                image.SetPixel(x, y, If(x < width \ 2, If(y < height \ 2, Color.Red, Color.Lime), If(y < height \ 2, Color.Blue, Color.Yellow)))
+            Next
+        Next
+        Return image
+    End Function
+
+    Function QrCode(text As String) As Bitmap
+        Return New BarcodeWriter With {.Format = BarcodeFormat.QR_CODE, .Options = New Common.EncodingOptions With {.Width = 120, .Height = 120}}.Write(text)
+    End Function
+
+    Function SameBytes(a As String, b As String) As Boolean
+        Return IO.File.Exists(a) AndAlso IO.File.Exists(b) AndAlso IO.File.ReadAllBytes(a).SequenceEqual(IO.File.ReadAllBytes(b))
+    End Function
+
+    Function Files(folder As String) As String()
+        If Not Directory.Exists(folder) Then Return {}
+        Return Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray()
+    End Function
+End Module
