@@ -464,6 +464,7 @@ VidSav1:                                        On Error Resume Next : .SaveCurr
                                                     Dim HD = MsgBox("输出磁盘" & Strings.Left(fplay, 1) & "空间不足，请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "消息")
                                                     If HD <> 4 Then GoTo VidMute Else GoTo VidSav1
                                                 End If
+                                                If ChMerge.Checked Then LstFiles = LstFiles & "file '" & mNme & "'" & vbCrLf
                                                 PGS += 1 : If Login.VLD = False And PGS >= 10 Then GoTo VidMute
                                                 Prg.Text = "状态：已提取：" & PGS & "/" & Avd & "；第" & i & "/" & pgCnt & "页；" & ii + 1 & "/" & ListBox1.Items.Count
                                                 Application.DoEvents() : PGS = PGS + 1
@@ -485,6 +486,7 @@ VidSav:                                     On Error Resume Next : totals.SaveCu
                                                 Dim HD = MsgBox("输出磁盘" & Strings.Left(fplay, 1) & "空间不足，请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "消息")
                                                 If HD <> 4 Then GoTo VidMute Else GoTo VidSav
                                             End If
+                                            If ChMerge.Checked Then LstFiles = LstFiles & "file '" & mNme & "'" & vbCrLf
                                             PGS += 1 : If Login.VLD = False And PGS >= 10 Then GoTo VidMute
                                             Prg.Text = "状态：已提取：" & PGS & "/" & Avd & "；第" & i & "/" & pgCnt & "页；" & ii + 1 & "/" & ListBox1.Items.Count
                                             Application.DoEvents() : PGS = PGS + 1
@@ -550,6 +552,8 @@ MyNume:                 If Login.VLD = False And PGS >= 10 Then Exit For Else Go
                                         Else
                                             If ChMerge.Checked Then LstFiles = LstFiles & "file '" & mTyp & "'" & vbCrLf
                                         End If
+                                    ElseIf ChMerge.Checked Then
+                                        LstFiles = LstFiles & "file '" & mTyp & "'" & vbCrLf
                                     End If
                                 End If
                                 If Login.VLD = False And PGS >= 10 Then GoTo AlExit

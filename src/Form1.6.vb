@@ -288,8 +288,9 @@ L0:
         ChMute.Enabled = False
         CmbMute.Enabled = False
         If ChMute.Checked Then
-            ' CmbMute.Text is passed as the duration argument. PdfName is still empty here, so the
-            ' silence file is named just "Mute" in TmpPath.
+            ' CmbMute.Text is passed as the duration argument. The silence file takes the extension
+            ' of the first clip, so that it joins the clips.
+            If ListBox2.Items.Count Then PdfName = Mid(ListBox2.Items.Item(0), InStrRev(ListBox2.Items.Item(0), "."))
             CmdText = "-ss 0 -t " & CmbMute.Text & " " & "-i " & Chr(34) & Login.AppPath & "\Mute.mp3" & Chr(34) & " -y -q:a 0 " &
                 Chr(34) & TmpPath & "\Mute" & PdfName & Chr(34)
             ShellExecute(0, "Open", "CutMedia.exe", CmdText, TmpPath, 0)
@@ -405,9 +406,8 @@ L0:
             End If
             On Error Resume Next
             If ChDel.Checked = True Then
-                ' Directory.Delete without recursion removes the clip folder only when it is
-                ' empty. Otherwise the error is swallowed.
-                Directory.Delete(ChangeTo)
+                ' The clip folder goes with the clips in it.
+                Directory.Delete(ChangeTo, True)
             End If
             If ChMergeAll.Checked = False Then Exit For
         Next

@@ -23,8 +23,11 @@ Module Media
         Return file
     End Function
 
+    ''' <summary>The length of the first stream, decoded to its end (a merge of mixed MPEG audio layers
+    ''' misleads the estimate from the bit rate).</summary>
     Function Duration(file As String) As Double
-        Return Val(Run("ffprobe", "-v error -show_entries format=duration -of csv=p=0 """ & file & """"))
+        Dim progress = Run("ffmpeg", "-v error -i """ & file & """ -map 0:0 -f null - -progress pipe:1")
+        Return Val(progress.Split({vbLf}, StringSplitOptions.None).Last(Function(line) line.StartsWith("out_time_us=")).Substring(12)) / 1000000.0
     End Function
 
     ''' <summary>A picture of four colored quarters.</summary>

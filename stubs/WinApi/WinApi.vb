@@ -34,14 +34,23 @@ Module WinApi
     End Function
 
     ''' <summary>Starts lpFile found in lpDirectory with the command line lpParameters, and returns at
-    ''' once; more than 32 means it started.</summary>
+    ''' once the program runs; more than 32 means it started.</summary>
     Function ShellExecute(hwnd As Long, lpOperation As String, lpFile As String, lpParameters As String, lpDirectory As String, nShowCmd As Long) As Long
+        Dim started As Process
         Try
-            Process.Start(New ProcessStartInfo(Path.Combine(lpDirectory, lpFile), lpParameters) With {.WorkingDirectory = lpDirectory, .UseShellExecute = False})
-            Return 42
+            started = Process.Start(New ProcessStartInfo(Path.Combine(lpDirectory, lpFile), lpParameters) With {.WorkingDirectory = lpDirectory, .UseShellExecute = False})
         Catch ex As Exception
             Return 2
         End Try
+        ' Windows returns once the process runs the program; Mono's child may not have loaded it yet.
+        Try
+            Do Until started.WaitForExit(10) OrElse started.ProcessName = Path.GetFileNameWithoutExtension(lpFile)
+                started.Refresh()
+            Loop
+        Catch ex As InvalidOperationException
+            ' It has ended already.
+        End Try
+        Return 42
     End Function
 
     ''' <summary>Downloads szURL into szFileName; 0 on success.</summary>
