@@ -305,7 +305,7 @@ L0:
         For item = 0 To ListBox1.Items.Count - 1
             If ChMergeAll.Checked = True Then
                 ListBox2.Items.Clear()
-                ListBox1.SelectedIndex = item
+                ListBox1.ClearSelected() : ListBox1.SelectedIndex = item
                 ListBox1_DoubleClick(sender, e)
             End If
             If ListBox2.Items.Count = 0 Then

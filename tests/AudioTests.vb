@@ -1,14 +1,6 @@
 ' J4: audio extracted from Screen (rendition) and RichMedia annotations, else through the fallback
 ' extractor, then converted to mp3 and merged, behind the unsponsored prompt (answered No).
 Module AudioTests
-    Private Function ScreenBook(name As String, clips As String()) As String
-        Dim pdf As New TestPdf()
-        pdf.AddPage({pdf.Screen(clips(0), "audio/mpeg", 100, 700), pdf.Screen(clips(1), "audio/mpeg", 300, 400)})
-        pdf.AddPage({pdf.Screen(clips(2), "audio/mpeg", 150, 200)})
-        pdf.Save(Path.Combine(Work, name))
-        Return Path.Combine(Work, name)
-    End Function
-
     Public Sub ScreenClipsInEachNamingMode()
         Dim clips = {Clip("a.mp3", 1, 300), Clip("b.mp3", 1, 500), Clip("c.mp3", 1, 700)}
         Dim form = Ui.Open()

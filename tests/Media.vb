@@ -25,6 +25,15 @@ Module Media
 
     ''' <summary>The length of the first stream, decoded to its end (a merge of mixed MPEG audio layers
     ''' misleads the estimate from the bit rate).</summary>
+    ''' <summary>A PDF of two pages holding three clips in Screen annotations.</summary>
+    Function ScreenBook(name As String, clips As String()) As String
+        Dim pdf As New TestPdf()
+        pdf.AddPage({pdf.Screen(clips(0), "audio/mpeg", 100, 700), pdf.Screen(clips(1), "audio/mpeg", 300, 400)})
+        pdf.AddPage({pdf.Screen(clips(2), "audio/mpeg", 150, 200)})
+        pdf.Save(Path.Combine(Work, name))
+        Return Path.Combine(Work, name)
+    End Function
+
     Function Duration(file As String) As Double
         Dim progress = Run("ffmpeg", "-v error -i """ & file & """ -map 0:0 -f null - -progress pipe:1")
         Return Val(progress.Split({vbLf}, StringSplitOptions.None).Last(Function(line) line.StartsWith("out_time_us=")).Substring(12)) / 1000000.0

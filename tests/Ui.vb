@@ -8,7 +8,8 @@ Module Ui
     Public ReadOnly Answers As New Dictionary(Of String, DialogResult)
     ''' <summary>The texts of the message boxes shown since the form opened.</summary>
     Public ReadOnly Boxes As New List(Of String)
-    ''' <summary>What is typed into the next file dialog's name box (or chosen in a folder dialog).</summary>
+    ''' <summary>What is typed into the next file dialog's name box, or chosen in a folder dialog;
+    ''' Nothing cancels the dialog.</summary>
     Public Choice As String
     Private WithEvents Clicker As New Timer With {.Interval = 100}
 
@@ -32,6 +33,11 @@ Module Ui
         Directory.CreateDirectory(folder)
         Choice = folder
         form.CmdSaveDir.PerformClick()
+    End Sub
+
+    ''' <summary>Raises a control's event as the user's mouse would (OnClick, OnDoubleClick, OnMouseUp).</summary>
+    Sub Raise(control As Control, handler As String, Optional args As EventArgs = Nothing)
+        GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {If(args, EventArgs.Empty)})
     End Sub
 
     Sub CloseAll()
@@ -63,7 +69,9 @@ Module Ui
                     button.PerformClick()
                 Case "DialogForm"
                     Dim dialog = Field(shown, "owner")
-                    If TypeOf dialog Is FileDialog Then
+                    If Choice Is Nothing Then
+                        CType(Field(dialog, "cancelButton"), Button).PerformClick()
+                    ElseIf TypeOf dialog Is FileDialog Then
                         CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = Choice
                         CType(Field(dialog, "openSaveButton"), Button).PerformClick()
                     Else
