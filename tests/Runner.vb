@@ -30,6 +30,15 @@ Module Runner
         Return If(failed = 0 AndAlso passed > 0, 0, 1)
     End Function
 
+    ''' <summary>Waits up to 10 s for what a started program does.</summary>
+    Function Eventually(condition As Func(Of Boolean)) As Boolean
+        Dim until = Now.AddSeconds(10)
+        While Not condition() AndAlso Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Return condition()
+    End Function
+
     Sub Check(condition As Boolean, what As String)
         If Not condition Then Throw New Exception("expected: " & what)
     End Sub
