@@ -131,9 +131,10 @@ Partial Public Class Form1
                     MsgBox("资源文件缺失，请重新获取安装包！安装包获取失败请联系作者QQ12345678。" & vbCrLf &
                            "确定后将立即下载缺失的资源文件！", MsgBoxStyle.Critical, "消息")
                     Me.Enabled = False : Dim DoFilet As Thread = New Thread(AddressOf DownLoadFilesDll)
-                    DoFilet.Start() : DownOk = False
+                    DownOk = False
                     On Error Resume Next
                     Kill(AppPath & "\CutMedia.dll")
+                    DoFilet.Start()
                     Dim DLPercent
                     Do
                         On Error Resume Next

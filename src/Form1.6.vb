@@ -244,12 +244,12 @@ L0:
             MsgBox("资源文件缺失，请重新获取安装包！安装包获取失败请联系作者QQ10000001。" & vbCrLf &
                    "确定后将立即下载缺失的资源文件，请保存到本程序的安装目录下！", vbCritical, "消息")
             Dim t As New Thread(AddressOf DownLoadFilesDll)
-            t.Start()
             DownOk = False
             On Error Resume Next
-            ' The old file is deleted before polling so the size read below reflects only the new
-            ' download.
+            ' The old file is deleted before the download starts, so the size read below reflects
+            ' only the new download.
             Kill(Login.AppPath & "\CutMedia.dll")
+            t.Start()
             Dim AA As Object
             Do
                 On Error Resume Next

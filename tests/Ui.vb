@@ -60,12 +60,13 @@ Module Ui
         For Each shown In Application.OpenForms.Cast(Of Form).ToList()
             Select Case shown.GetType().Name
                 Case "MessageBoxForm"
+                    Dim buttons = CType(Field(shown, "buttons"), Button())?.Where(Function(b) b IsNot Nothing)
                     Dim text = CStr(Field(shown, "msgbox_text"))
-                    Boxes.Add(text)
-                    Dim buttons = CType(Field(shown, "buttons"), Button()).Where(Function(b) b IsNot Nothing)
                     Dim wanted = Answers.Where(Function(a) text.Contains(a.Key)).Select(Function(a) a.Value.ToString()).FirstOrDefault()
-                    Dim button = If(buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = wanted),
-                                 If(buttons.FirstOrDefault(Function(b) b.Text = "OK"), buttons.First(Function(b) b.Text = "No")))
+                    Dim button = buttons?.FirstOrDefault(Function(b) b.Text.Replace("&", "") = If(buttons.Any(Function(b2) b2.Text = wanted), wanted, If(buttons.Any(Function(b2) b2.Text = "OK"), "OK", "No")))
+                    ' A box is answered once, when its buttons are there.
+                    If button Is Nothing OrElse shown.DialogResult <> DialogResult.None Then Continue For
+                    Boxes.Add(text)
                     button.PerformClick()
                 Case "DialogForm"
                     Dim dialog = Field(shown, "owner")
