@@ -7,9 +7,7 @@ Module ImageTests
             pdf.AddPage({}, images)
         Next
         pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = Ui.Open()
-        AddPdfs(form, Path.Combine(Work, "book.pdf"))
-        SaveTo(form, Path.Combine(Work, "out"))
+        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
         form.OptPics.Checked = True
         Return form
     End Function

@@ -4,9 +4,7 @@ Module MergeTests
     Public Sub OnePdfWithSilenceThenAllRemovingClips()
         Dim clips = {Clip("a.mp3", 1, 300), Clip("b.mp3", 1, 500), Clip("c.mp3", 2, 700)}
         Dim books = {ScreenBook("one.pdf", clips), ScreenBook("two.pdf", clips)}
-        Dim form = Ui.Open()
-        AddPdfs(form, books)
-        SaveTo(form, Path.Combine(Work, "out"))
+        Dim form = OpenWith(books)
         form.CmdExtract.PerformClick()
         form.OptMerge.Checked = True
         form.ListBox1.SelectedIndex = 1

@@ -2,9 +2,7 @@
 Module OutputTests
     Public Sub SavedFolderAndInSitu()
         Dim book = ScreenBook("book.pdf", {Clip("a.mp3", 1, 300), Clip("b.mp3", 1, 500), Clip("c.mp3", 1, 700)})
-        Dim form = Ui.Open()
-        AddPdfs(form, book)
-        SaveTo(form, Path.Combine(Work, "out"))
+        Dim form = OpenWith(book)
         Check(form.LSaveDir.Text = Path.Combine(Work, "out"), "the chosen folder shown")
         form.CmdExtract.PerformClick()
         Check(GetSetting("DCPdfAudioExtractor", "Default", "SavePath") = Path.Combine(Work, "out"), "the folder saved as SavePath")

@@ -4,9 +4,7 @@
 Module PlayTests
     Public Sub NoPlayerGivesTheMessage()
         Dim book = ScreenBook("book.pdf", {Clip("a.mp3", 1, 300), Clip("b.mp3", 2, 500), Clip("c.mp3", 1, 700)})
-        Dim form = Ui.Open()
-        AddPdfs(form, book)
-        SaveTo(form, Path.Combine(Work, "out"))
+        Dim form = OpenWith(book)
         form.CmdExtract.PerformClick()
         form.OptMerge.Checked = True
         form.ListBox1.SelectedIndex = 0

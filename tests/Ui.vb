@@ -22,6 +22,14 @@ Module Ui
         Return form
     End Function
 
+    ''' <summary>Opens the window with the PDFs listed and out\ in the work folder chosen for output.</summary>
+    Function OpenWith(ParamArray pdfs As String()) As Form1
+        Dim form = Open()
+        AddPdfs(form, pdfs)
+        SaveTo(form, Path.Combine(Work, "out"))
+        Return form
+    End Function
+
     ''' <summary>Adds the PDFs through the file dialog of 添加Pdf文件.</summary>
     Sub AddPdfs(form As Form1, ParamArray files As String())
         Choice = String.Join(" ", files.Select(Function(file) """" & file & """"))
