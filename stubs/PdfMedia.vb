@@ -69,7 +69,8 @@ Friend Module PdfMedia
     Function ClipOf(annot As DictionaryToken, scanner As IPdfTokenScanner) As MediaFile
         Dim clip = Item(Of DictionaryToken)(Item(Of DictionaryToken)(Item(Of DictionaryToken)(annot, "A", scanner), "R", scanner), "C", scanner)
         Dim media = FileOf(Item(Of DictionaryToken)(clip, "D", scanner), scanner)
-        If media IsNot Nothing AndAlso Text(clip, "CT", scanner) <> "" Then media.MimeType = Text(clip, "CT", scanner)
+        Dim mimeType = Text(clip, "CT", scanner)
+        If media IsNot Nothing AndAlso mimeType <> "" Then media.MimeType = mimeType
         Return media
     End Function
 

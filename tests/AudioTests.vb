@@ -24,8 +24,7 @@ Module AudioTests
         Dim pdf As New TestPdf()
         pdf.AddPage({pdf.RichMedia(clips(0), "audio/mpeg", 300, 400)})
         pdf.AddPage({pdf.RichMedia(clips(1), "audio/mpeg", 60, 600)})
-        pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
         form.CmdExtract.PerformClick()
         Dim folder = Path.Combine(Work, "out", "book")
         Check(Files(folder).SequenceEqual({"第1页_5050_1.mpa", "第2页_2510_1.mpa"}), "clips named by page and position, not " & String.Join(" ", Files(folder)))
@@ -37,8 +36,7 @@ Module AudioTests
         Dim pdf As New TestPdf()
         pdf.AddPage({pdf.Attachment(clips(0), "audio/mpeg")})
         pdf.AddPage({pdf.Attachment(clips(1), "audio/mpeg"), pdf.Attachment(clips(2), "audio/mpeg")})
-        pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
         form.CmdExtract.PerformClick()
         Dim folder = Path.Combine(Work, "out", "book")
         Check(Files(folder).SequenceEqual({"000001.mpa", "000002.mpa", "000003.mpa"}), "numbered clips, not " & String.Join(" ", Files(folder)))
@@ -55,8 +53,7 @@ Module AudioTests
         Dim clip1 = Clip("a.mp3", 0.5)
         Dim pdf As New TestPdf()
         pdf.AddPage(Enumerable.Range(0, 12).Select(Function(i) pdf.Screen(clip1, "audio/mpeg", 20 + 40 * i, 500)))
-        pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
         form.CmdExtract.PerformClick()
         Check(Files(Path.Combine(Work, "out", "book")).Length = 10, "10 of the 12 clips, not " & Files(Path.Combine(Work, "out", "book")).Length)
     End Sub
@@ -65,8 +62,7 @@ Module AudioTests
         Dim clips = {Clip("a.mp3", 1, 300), Clip("b.mp3", 2, 500)}
         Dim pdf As New TestPdf()
         pdf.AddPage({pdf.RichMedia(clips(0), "audio/mpeg", 300, 400), pdf.RichMedia(clips(1), "audio/mpeg", 60, 600)})
-        pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
         form.CmbName.SelectedIndex = 1
         form.ChToMp3.Checked = True
         form.CmdExtract.PerformClick()
@@ -79,8 +75,7 @@ Module AudioTests
         Dim clips = {Clip("a.mp3", 1, 300), Clip("b.mp3", 2, 500)}
         Dim pdf As New TestPdf()
         pdf.AddPage({pdf.Screen(clips(0), "audio/mpeg", 300, 400), pdf.Screen(clips(1), "audio/mpeg", 60, 600)})
-        pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
         form.ChMerge.Checked = True
         form.ChMute.Checked = False
         form.CmdExtract.PerformClick()

@@ -6,8 +6,7 @@ Module ImageTests
         For Each images In pages
             pdf.AddPage({}, images)
         Next
-        pdf.Save(Path.Combine(Work, "book.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "book.pdf"))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
         form.OptPics.Checked = True
         Return form
     End Function

@@ -30,8 +30,7 @@ Module Media
         Dim pdf As New TestPdf()
         pdf.AddPage({pdf.Screen(clips(0), "audio/mpeg", 100, 700), pdf.Screen(clips(1), "audio/mpeg", 300, 400)})
         pdf.AddPage({pdf.Screen(clips(2), "audio/mpeg", 150, 200)})
-        pdf.Save(Path.Combine(Work, name))
-        Return Path.Combine(Work, name)
+        Return pdf.Save(name)
     End Function
 
     Function Duration(file As String) As Double

@@ -63,7 +63,9 @@ Class TestPdf
         EmbeddedFiles.Add("(" & IO.Path.GetFileName(clip) & ") " & Spec(clip, mime))
     End Sub
 
-    Sub Save(file As String)
+    ''' <summary>Writes the PDF under the given name in the work folder, and returns its path.</summary>
+    Function Save(name As String) As String
+        Dim file = IO.Path.Combine(Work, name)
         Dim names = If(EmbeddedFiles.Count = 0, "", " /Names << /EmbeddedFiles << /Names [" & String.Join(" ", EmbeddedFiles) & "] >> >>")
         Dim all As New List(Of Byte())({Encoding.ASCII.GetBytes("<< /Type /Catalog /Pages 2 0 R" & names & " >>"),
             Encoding.ASCII.GetBytes("<< /Type /Pages /Count " & Pages.Count & " /Kids [" & String.Join(" ", Pages.Select(Function(p) p & " 0 R")) & "] >>")})
@@ -85,5 +87,6 @@ Class TestPdf
             Next
             write("trailer" & vbLf & "<< /Size " & (all.Count + 1) & " /Root 1 0 R >>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF")
         End Using
-    End Sub
+        Return file
+    End Function
 End Class

@@ -6,11 +6,10 @@ Module VideoTests
         Dim rich As New TestPdf()
         rich.AddPage({rich.RichMedia(videos(0), "video/mp4", 100, 100)})
         rich.AddPage({rich.RichMedia(videos(1), "video/mp4", 100, 100)})
-        rich.Save(Path.Combine(Work, "rich.pdf"))
+        Dim richBook = rich.Save("rich.pdf")
         Dim screen As New TestPdf()
         screen.AddPage({screen.Screen(videos(0), "video/mp4", 100, 100), screen.Screen(videos(1), "video/mp4", 300, 100)})
-        screen.Save(Path.Combine(Work, "screen.pdf"))
-        Dim form = OpenWith(Path.Combine(Work, "screen.pdf"), Path.Combine(Work, "rich.pdf"))
+        Dim form = OpenWith(screen.Save("screen.pdf"), richBook)
         form.OptVedio.Checked = True
         form.CmdExtract.PerformClick()
         Check(Files(Path.Combine(Work, "out", "rich")).SequenceEqual({"第1页_第1个.mp4", "第2页_第1个.mp4"}), "RichMedia videos named by page, not " & String.Join(" ", Files(Path.Combine(Work, "out", "rich"))))

@@ -4,6 +4,7 @@ Module Explorer
     Sub Main()
         Dim line = "explorer " & String.Join(" ", Environment.GetCommandLineArgs().Skip(1))
         Console.WriteLine(line)
-        If Environment.GetEnvironmentVariable("STANDIN_LOG") <> "" Then IO.File.AppendAllText(Environment.GetEnvironmentVariable("STANDIN_LOG"), line & vbLf)
+        Dim log = Environment.GetEnvironmentVariable("STANDIN_LOG")
+        If log <> "" Then IO.File.AppendAllText(log, line & vbLf)
     End Sub
 End Module
