@@ -478,6 +478,7 @@ VidSav1:                                        On Error Resume Next : .SaveCurr
                                     totals = New Bytescout.PDFExtractor.MultimediaExtractor
                                     totals.LoadDocumentFromFile(filename)
                                     If totals.GetFirstVideo() Then
+                                        Cnt = 0
                                         Do
                                             Cnt = Cnt + 1
                                             mxt = totals.GetCurrentVideoExtension() : If mxt Is Nothing Then mxt = ".mp4"

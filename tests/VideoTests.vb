@@ -1,5 +1,5 @@
-' J5: video extracted from RichMedia annotations, and from Screen annotations through the fallback
-' extractor, then merged.
+' J5: video extracted from RichMedia annotations, and from Screen annotations of the PDF listed after
+' them through the fallback extractor, numbered from 000001, then merged.
 Module VideoTests
     Public Sub RichMediaAndScreenVideosMerged()
         Dim videos = {Video("a.mp4", 1), Video("b.mp4", 2)}
@@ -9,12 +9,12 @@ Module VideoTests
         Dim richBook = rich.Save("rich.pdf")
         Dim screen As New TestPdf()
         screen.AddPage({screen.Screen(videos(0), "video/mp4", 100, 100), screen.Screen(videos(1), "video/mp4", 300, 100)})
-        Dim form = OpenWith(screen.Save("screen.pdf"), richBook)
+        Dim form = OpenWith(richBook, screen.Save("screen.pdf"))
         form.OptVedio.Checked = True
         form.CmdExtract.PerformClick()
         Check(Files(Path.Combine(Work, "out", "rich")).SequenceEqual({"第1页_第1个.mp4", "第2页_第1个.mp4"}), "RichMedia videos named by page, not " & String.Join(" ", Files(Path.Combine(Work, "out", "rich"))))
         Check(SameBytes(Path.Combine(Work, "out", "rich", "第2页_第1个.mp4"), videos(1)), "the second video's bytes")
-        Check(Files(Path.Combine(Work, "out", "screen")).SequenceEqual({"000001.mp4", "000002.mp4"}), "Screen videos numbered, not " & String.Join(" ", Files(Path.Combine(Work, "out", "screen"))))
+        Check(Files(Path.Combine(Work, "out", "screen")).SequenceEqual({"000001.mp4", "000002.mp4"}), "the second PDF's Screen videos numbered from 000001, not " & String.Join(" ", Files(Path.Combine(Work, "out", "screen"))))
         Check(SameBytes(Path.Combine(Work, "out", "screen", "000001.mp4"), videos(0)), "the first video's bytes")
         SaveTo(form, Path.Combine(Work, "merged"))
         form.ChMerge.Checked = True
