@@ -36,7 +36,7 @@ Module WinApi
     ''' <summary>Starts lpFile found in lpDirectory with the command line lpParameters, and returns at
     ''' once the program runs; more than 32 means it started.</summary>
     Function ShellExecute(hwnd As Long, lpOperation As String, lpFile As String, lpParameters As String, lpDirectory As String, nShowCmd As Long) As Long
-        Dim started As Process
+        Dim started As System.Diagnostics.Process
         Try
             started = Process.Start(New ProcessStartInfo(Path.Combine(lpDirectory, lpFile), lpParameters) With {.WorkingDirectory = lpDirectory, .UseShellExecute = False})
         Catch ex As Exception
