@@ -23,8 +23,6 @@ Module Media
         Return file
     End Function
 
-    ''' <summary>The length of the first stream, decoded to its end (a merge of mixed MPEG audio layers
-    ''' misleads the estimate from the bit rate).</summary>
     ''' <summary>A PDF of two pages holding three clips in Screen annotations.</summary>
     Function ScreenBook(name As String, clips As String()) As String
         Dim pdf As New TestPdf()
@@ -33,6 +31,8 @@ Module Media
         Return pdf.Save(name)
     End Function
 
+    ''' <summary>The length of the first stream, decoded to its end (a merge of mixed MPEG audio layers
+    ''' misleads the estimate from the bit rate).</summary>
     Function Duration(file As String) As Double
         Dim progress = Run("ffmpeg", "-v error -i """ & file & """ -map 0:0 -f null - -progress pipe:1")
         Return Val(progress.Split({vbLf}, StringSplitOptions.None).Last(Function(line) line.StartsWith("out_time_us=")).Substring(12)) / 1000000.0
