@@ -1,0 +1,2 @@
+<!-- Reply of the sponsor server stand-in, which refuses every login. -->
+Username not existed
