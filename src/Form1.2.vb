@@ -57,21 +57,19 @@ Partial Public Class Form1
 
   Private Sub DownLoadFiles()
     DownOk = False
-    mDownloadFile(Url, LocFile)
-    DownOk = True
+    DownOk = mDownloadFile(Url, LocFile)
   End Sub
 
 
   Private Sub DownLoadFilesDll()
     DownOk = False
     If DLNet Then
-      mDownloadFile("https://onlinedown.rbread04.cn/huajunsafe/dotNetFx40_Full_setup.exe", Login.AppPath & "\MsNet4.0.exe")
+      DownOk = mDownloadFile("https://onlinedown.rbread04.cn/huajunsafe/dotNetFx40_Full_setup.exe", Login.AppPath & "\MsNet4.0.exe")
     ElseIf InstallPack Then
-      mDownloadFile("http://www.downloads.example/downs/" & ServDllUrl, Login.AppPath & "\" & LocDllFile)
+      DownOk = mDownloadFile("https://www.downloads.example/downs/" & ServDllUrl, Login.AppPath & "\" & LocDllFile)
     Else
-      mDownloadFile("http://www.downloads.example/downs/CutMedia.dll", Login.AppPath & "\CutMedia.dll")
+      DownOk = mDownloadFile("https://www.downloads.example/downs/CutMedia.dll", Login.AppPath & "\CutMedia.dll")
     End If
-    DownOk = True
   End Sub
 
 
@@ -101,7 +99,7 @@ Partial Public Class Form1
       e.Cancel = True
     End If
 
-    If Login.HasLogin Then
+    If Login.HasLogin And Not e.Cancel Then
       WB.Navigate(Login.LoginOutUrl)
       Do
         Application.DoEvents()

@@ -40,7 +40,7 @@ Partial Public Class Form1
         End If
 
         Dim INITCAP As String = "cmd.exe /c takeown /f " & Chr(34) & AppPath & "\" & ExeFileName & Chr(34)
-        INITCAP = INITCAP & " " & "icacls " & Chr(34) & AppPath & "\" & ExeFileName & "." & Chr(34) & " /grant administrators:F"
+        INITCAP = INITCAP & " & " & "icacls " & Chr(34) & AppPath & "\" & ExeFileName & "." & Chr(34) & " /grant administrators:F"
         Shell(INITCAP, vbHide) '提权，win7需要
 
         Dim bll As Boolean
@@ -232,8 +232,8 @@ Partial Public Class Form1
     '
     Private Sub CmdSaveDir_Click(sender As Object, e As System.EventArgs) Handles CmdSaveDir.Click
         On Error Resume Next
-        PathOpen.ShowDialog()
-        If Err.Number = 0 Then LSaveDir.Text = PathOpen.SelectedPath
+        Dim Rst As DialogResult = PathOpen.ShowDialog()
+        If Err.Number = 0 And Rst = DialogResult.OK Then LSaveDir.Text = PathOpen.SelectedPath
         PathOpen.Dispose()
     End Sub
     '
@@ -323,10 +323,12 @@ Partial Public Class Form1
         Dim sw As Integer = sbitmap.Width
         Dim sh As Integer = sbitmap.Height
         Dim ssDeString As String = ""
-        For i As Integer = 0 To 8
-            Dim bt2 As Bitmap = sbitmap.Clone
+        ' The whole picture first, then each of its nine half-size regions.
+        Dim bt2 As Bitmap = sbitmap.Clone
+        For i As Integer = 0 To 9
             ssDeString = decoder.decode(New QRCodeBitmapImage(bt2), System.Text.Encoding.UTF8)
             If ssDeString <> "" Then Exit For
+            bt2.Dispose()
             If i = 0 Then
                 bt2 = VBNetImgCut(sbitmap, 0, 0, CInt(sw / 2), CInt(sh / 2))
             ElseIf i = 1 Then
@@ -346,9 +348,9 @@ Partial Public Class Form1
             ElseIf i = 8 Then
                 bt2 = VBNetImgCut(sbitmap, CInt(sw / 2), CInt(sh / 2), CInt(sw / 2), CInt(sh / 2))
             End If
-            bt2.Dispose()
-            bt2 = Nothing
         Next
+        bt2.Dispose()
+        bt2 = Nothing
         sbitmap.Dispose()
         sbitmap = Nothing
         decoder = Nothing

@@ -144,7 +144,7 @@ Partial Public Class Form1
                     If Val(Strings.Left(iVersion, 2)) >= 40 Then
                         Me.Net40 = True
                     End If
-                    If Val(Strings.Left(iVersion, 3)) >= 461 Then
+                    If Val(Strings.Left(iVersion, 3)) >= 461 Or Val(Strings.Left(iVersion, 2)) >= 47 Then
                         Me.Net461 = True
                     End If
                     If Val(Strings.Left(iVersion, 2)) >= 46 Then
@@ -182,7 +182,7 @@ Partial Public Class Form1
                     If Val(Strings.Left(iVersion, 2)) >= 40 Then
                         Me.Net40 = True
                     End If
-                    If Val(Strings.Left(iVersion, 3)) >= 461 Then
+                    If Val(Strings.Left(iVersion, 3)) >= 461 Or Val(Strings.Left(iVersion, 2)) >= 47 Then
                         Me.Net461 = True
                     End If
                     If Val(Strings.Left(iVersion, 2)) >= 46 Then

@@ -19,7 +19,7 @@ Partial Public Class Form1
             Shell("explorer.exe https://www.microsoft.com/en-us/download/details.aspx?id=17851", vbNormalFocus)
             DLNet = True
             Dim DNthread As Thread = New Thread(AddressOf DownLoadFilesDll)
-            DLNet = False : DNthread.Start() : DownOk = False
+            DownOk = False : DNthread.Start()
             Dim DLPercent
             Do
                 On Error Resume Next
@@ -27,8 +27,8 @@ Partial Public Class Form1
                 DLPercent = Strings.Left(100 * NetVer / 868, 6)
                 Me.Text = Tag & "   Net4.0资源文件下载中..." & DLPercent & "%"
                 Thread.Sleep(1000) : Application.DoEvents()
-            Loop While DownOk = False And Val(DLPercent) <= 99.9
-            Me.Enabled = True
+            Loop While DNthread.IsAlive
+            Me.Enabled = True : DLNet = False
             If DownOk Then
                 MsgBox("Net4.0资源文件下载成功！请立即安装！", MsgBoxStyle.Information, "消息")
                 Dim proc As Process = Process.Start(AppPath & "\MsNet4.0.exe")
@@ -61,7 +61,7 @@ Partial Public Class Form1
                 Kill(AppPath & "\Aspose.pdf.dll")
                 InstallPack = True
                 Dim DoFiles As Thread = New Thread(AddressOf DownLoadFilesDll)
-                InstallPack = False : DoFiles.Start() : DownOk = False
+                DownOk = False : DoFiles.Start()
                 Dim DLPercent
                 Do
                     On Error Resume Next
@@ -69,8 +69,8 @@ Partial Public Class Form1
                     DLPercent = Strings.Left(100 * NetVer / DllSize, 6)
                     Me.Text = Tag & "   资源文件下载中..." & DLPercent & "%"
                     Thread.Sleep(1000) : Application.DoEvents()
-                Loop While DownOk = False And Val(DLPercent) <= 99.9
-                Me.Enabled = True
+                Loop While DoFiles.IsAlive
+                Me.Enabled = True : InstallPack = False
                 If DownOk Then
                     MsgBox("资源文件下载成功！", MsgBoxStyle.Information, "消息")
                 Else
@@ -89,16 +89,16 @@ Partial Public Class Form1
                 ServDllUrl = ServByteDllUrl : LocDllFile = LocByteDllFile
                 InstallPack = True
                 Dim DoFiles As Thread = New Thread(AddressOf DownLoadFilesDll)
-                InstallPack = False : DoFiles.Start() : DownOk = False
+                DownOk = False : DoFiles.Start()
                 Dim DLPercent
                 Do
                     On Error Resume Next
-                    NetVer = FileLen(AppPath & "\Aspose.pdf.dll") / 1024
+                    NetVer = FileLen(AppPath & "\Bytescout.PDFExtractor.dll") / 1024
                     DLPercent = Strings.Left(100 * NetVer / ByteSize, 6)
                     Me.Text = Tag & "   资源文件下载中..." & DLPercent & "%"
                     Thread.Sleep(1000) : Application.DoEvents()
-                Loop While DownOk = False And Val(DLPercent) <= 99.9
-                Me.Enabled = True
+                Loop While DoFiles.IsAlive
+                Me.Enabled = True : InstallPack = False
                 If DownOk Then
                     MsgBox("资源文件下载成功！", MsgBoxStyle.Information, "消息")
                 Else
@@ -139,10 +139,10 @@ Partial Public Class Form1
                     Do
                         On Error Resume Next
                         fL = FileLen(AppPath & "\CutMedia.dll")
-                        DLPercent = Strings.Left(100 * fL / 39874, 6)
+                        DLPercent = Strings.Left(100 * fL / 1024 / 39874, 6)
                         Me.Text = Tag & "   资源文件下载中..." & DLPercent & "%"
                         Thread.Sleep(1000) : Application.DoEvents()
-                    Loop While DownOk = False And Val(DLPercent) <= 99.9
+                    Loop While DoFilet.IsAlive
                     Me.Enabled = True
                     If DownOk Then
                         MsgBox("资源文件下载成功!", MsgBoxStyle.Information, "消息")
@@ -184,7 +184,7 @@ RegChk: If CmdReg.Enabled Then
                 Dim Timer As Long = 0
                 Dim MyExtract As New Aspose.Pdf.Facades.PdfExtractor()
                 On Error Resume Next
-                MyExtract.BindPdf(filename) : If Err.Number Then GoTo NxtPic
+                MyExtract.BindPdf(filename) : If Err.Number Then GoTo ImgEnd
                 MyExtract.Resolution = 300 : MyExtract.ExtractImage()
                 If MyExtract.HasNextImage() Then
                     Dim pW% = MyExtract.Document.Pages(1).Rect.Width, pH% = MyExtract.Document.Pages(1).Rect.Height
@@ -207,7 +207,7 @@ NxtImg:             If CmbType.SelectedIndex = 0 Then
                     End If
                     If Err.Number = 61 Then
                         Dim HD = MsgBox("输出磁盘" & Strings.Left(fplay, 1) & "空间不足，请释放空间后重试保存！", MsgBoxStyle.OkCancel + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "消息")
-                        If HD = MsgBoxResult.Cancel Then Exit For
+                        If HD = MsgBoxResult.Cancel Then MyExtract.Close() : MyExtract.Dispose() : Exit For
                     End If : If Err.Number = 61 Then GoTo NxtImg
                     On Error Resume Next : Kill(mpic)
                     If ChFilter.Checked Or ChFilterQR.Checked Then
@@ -230,7 +230,7 @@ NxtImg:             If CmbType.SelectedIndex = 0 Then
                                 Else : cnt = cnt + 1
                                 End If
                             Else
-                                cnt = cnt + 1
+                                myP.Dispose() : cnt = cnt + 1
                             End If
                         End If
                     Else
@@ -251,6 +251,7 @@ NxtPic:         Application.DoEvents()
                 audmuti = False : CmbName.SelectedIndex = fnc : FiliCup = False : LstFiles = "" : PicCount = 1 : HasAud = False
                 If Dir(ListBox1.Items(ii), vbNormal) = "" Or ListBox1.Items(ii) = "" Then ii = ii + 1
                 PGS = 0 : On Error Resume Next : ListBox1.ClearSelected() : ListBox1.SelectedIndex = ii
+                If pdoc IsNot Nothing Then pdoc.Dispose()
                 filename = ListBox1.Items(ii) : On Error Resume Next : pdoc = New Document(filename)
                 If Err.Number Then Continue For
                 pgCnt = pdoc.Pages.Count : PGS = 0
@@ -408,9 +409,8 @@ AudSav1:                                        On Error Resume Next : .SaveCurr
                                                 Application.DoEvents()
                                             Loop While .GetNextAudio
                                         End If
-                                        .Dispose()
                                     Next
-AudMute:                            If Login.VLD = False And PGS >= 10 Then Exit For Else GoTo NxtPDfFil
+AudMute:                            .Dispose() : If Login.VLD = False And PGS >= 10 Then Exit For Else GoTo NxtPDfFil
                                 End If
                                 .LoadDocumentFromFile(filename)
                                 If .GetFirstAudio() Then
@@ -468,10 +468,9 @@ VidSav1:                                        On Error Resume Next : .SaveCurr
                                                 If ChMerge.Checked Then LstFiles = LstFiles & "file '" & mNme & "'" & vbCrLf
                                                 PGS += 1 : If Login.VLD = False And PGS >= 10 Then GoTo VidMute
                                                 Prg.Text = "状态：已提取：" & PGS & "/" & Avd & "；第" & i & "/" & pgCnt & "页；" & ii + 1 & "/" & ListBox1.Items.Count
-                                                Application.DoEvents() : PGS = PGS + 1
+                                                Application.DoEvents()
                                             Loop While .GetNextVideo
                                         End If
-                                        .Dispose()
                                     Next
                                 Else
                                     .Dispose() : totals = Nothing
@@ -491,7 +490,7 @@ VidSav:                                     On Error Resume Next : totals.SaveCu
                                             If ChMerge.Checked Then LstFiles = LstFiles & "file '" & mNme & "'" & vbCrLf
                                             PGS += 1 : If Login.VLD = False And PGS >= 10 Then GoTo VidMute
                                             Prg.Text = "状态：已提取：" & PGS & "/" & Avd & "；第" & i & "/" & pgCnt & "页；" & ii + 1 & "/" & ListBox1.Items.Count
-                                            Application.DoEvents() : PGS = PGS + 1
+                                            Application.DoEvents()
                                         Loop While totals.GetNextVideo
                                     Else
                                         GoTo MyNume
@@ -499,7 +498,7 @@ VidSav:                                     On Error Resume Next : totals.SaveCu
                                 End If
                             Else : GoTo MyNume
                             End If
-VidMute:
+VidMute:                .Dispose()
                         End With
 MyNume:                 If Login.VLD = False And PGS >= 10 Then Exit For Else GoTo NxtPDfFil
                     End If

@@ -95,11 +95,9 @@ L0:
             ' and "" when the listing is done.
             xFileNames = Dir(xPathName & "\*.*")
 
-            ' ListBox2 is cleared only when the folder has files, so an empty or missing folder
-            ' leaves the previous list in place. CmdMerge clears it first in merge-all mode, so
-            ' such a PDF ends up with no clips and is skipped.
+            ' An empty or missing folder leaves list 2 empty, so such a PDF has no clips to merge.
+            ListBox2.Items.Clear()
             If xFileNames <> "" Then
-                ListBox2.Items.Clear()
 
                 While xFileNames <> ""
                     ListBox2.Items.Add(xPathName + "\" & xFileNames)
@@ -223,7 +221,7 @@ L0:
         Dim xline As Integer
         Dim str1 As String = ""
         Dim CmdText As String = ""
-        Dim vt As VariantType
+        Dim vt As String
         Dim checkExists As Long, item As Int32, Mb As Int32
 
         ' With nothing loaded, this loads the clips of the selected PDF (or the first one) and
@@ -238,7 +236,8 @@ L0:
             Exit Sub
         End If
         ' Length is converted to whole megabytes with rounding, so 37.6 MB counts as 38 and passes
-        ' the check.
+        ' the check. A missing file counts as 0.
+        On Error Resume Next
         checkExists = FileLen(Login.AppPath & "\CutMedia.dll") / 1024 / 1024
         If checkExists < 38 Then
             MsgBox("资源文件缺失，请重新获取安装包！安装包获取失败请联系作者QQ10000001。" & vbCrLf &
@@ -254,13 +253,13 @@ L0:
             Do
                 On Error Resume Next
                 checkExists = FileLen(Login.AppPath & "\CutMedia.dll")
-                ' Percentage is 100 * bytes / 39874, cut to six characters. For example, 19937
-                ' bytes shows "50". Polling stops when DownOk is set or the figure passes 99.9.
-                AA = Strings.Left((CLng(100) * checkExists) / 39874, 6)
+                ' Percentage is 100 * kilobytes / 39874, cut to six characters. For example, 19937
+                ' kilobytes shows "50". Polling stops when the download ends.
+                AA = Strings.Left((CLng(100) * checkExists / 1024) / 39874, 6)
                 Me.Text = Me.Tag & "   资源文件下载中..." & AA & "%"
                 Thread.Sleep(1000)
                 System.Windows.Forms.Application.DoEvents()
-            Loop While DownOk = False And Val(AA) <= 99.9
+            Loop While t.IsAlive
             If DownOk = True Then
                 MsgBox("资源文件下载成功,可正常使用了。", vbOKOnly + vbInformation, "消息")
             Else
@@ -347,9 +346,9 @@ L0:
                     On Error Resume Next
                     vt = Math.Round(FileLen(ChangeMerging + "\" & MergName & PdfName) / 1024 / 1024, 3)
                     If vt > 0 And vt < 1 Then
-                        vt = CType(Chr(48) & vt & "mb", VariantType)
+                        vt = Chr(48) & vt & "mb"
                     Else
-                        vt = CType(vt & "mb", VariantType)
+                        vt = vt & "mb"
                     End If
                     If DrawMode = 0 Then
                         If ChMergeAll.Checked = False Then
@@ -372,15 +371,15 @@ L0:
                     While CheckApplicationIsRunMe("CutMedia.exe") = True
                         If DrawMode = 0 Then
                             On Error Resume Next
-                            vt = Math.Round(FileLen(ChangeMerging + "\" & MergName & ".mp3") / 1024 / 1024, 3)
+                            vt = Math.Round(FileLen(ChangeMerging + "\" & MergName & PdfName) / 1024 / 1024, 3)
                         Else
                             On Error Resume Next
-                            vt = Math.Round(FileLen(ChangeMerging + "\" & MergName & ".mp4") / 1024 / 1024, 3)
+                            vt = Math.Round(FileLen(ChangeMerging + "\" & MergName & PdfName) / 1024 / 1024, 3)
                         End If
                         If vt > 0 And vt < 1 Then
-                            vt = CType(Chr(48) & vt & "mb", VariantType)
+                            vt = Chr(48) & vt & "mb"
                         Else
-                            vt = CType(vt & "mb", VariantType)
+                            vt = vt & "mb"
                         End If
                         If DrawMode = 0 Then
                             If ChMergeAll.Checked = False Then
@@ -468,9 +467,8 @@ L0:
         If Err.Number <> 0 Then
             MsgBox("播放媒体的默认应用程序损坏或者未安装或者未指定，请先安装或设置默认播放程序之后重试。", vbOKOnly + vbCritical, "消息")
         Else
+            ' The player runs on its own; PPlay is kept so CmdDel can stop it.
             System.Windows.Forms.Application.DoEvents()
-            ' Blocks this thread until the player exits. PPlay is kept so CmdDel can stop it.
-            PPlay.WaitForExit()
         End If
     End Sub
 

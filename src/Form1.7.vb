@@ -37,7 +37,7 @@ Partial Public Class Form1
         ' Count And (Button = Right) works because True converts to -1, so the result is Count
         ' when right-clicked and 0 otherwise. The prompt only shows for a non-empty list, and
         ' Cancel is the default button.
-        If ListBox1.Items.Count And e.Button = MouseButtons.Right Then If MsgBox("清空文件列表？", MsgBoxStyle.OkCancel + vbCritical + vbQuestion + vbDefaultButton2, "消息") = vbOK Then ListBox1.Items.Clear()
+        If ListBox1.Items.Count And e.Button = MouseButtons.Right Then If MsgBox("清空文件列表？", MsgBoxStyle.OkCancel + vbQuestion + vbDefaultButton2, "消息") = vbOK Then ListBox1.Items.Clear()
     End Sub
 #End Region
 End Class

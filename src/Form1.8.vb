@@ -249,7 +249,7 @@ Partial Public Class Form1
                                 FL = FileLen(Tmpmp3)
 
                                 Application.DoEvents()
-                            Loop Until FL <> 0
+                            Loop Until FL <> 0 Or Not IO.File.Exists(TmpFile) Or Not Me.ChManmal.Checked
 
                             ListBox2.Items.Add(Tmpmp3)
                             MamI = ListBox2.Items.Count
@@ -344,7 +344,7 @@ Partial Public Class Form1
                 If ChMerge.Checked Then
                     Call Shell("explorer.exe /select, """ & LSaveDir.Text & "\" & Bookname & CodeRs & """", vbNormalFocus)
                 Else
-                    Call Shell("explorer.exe " & LSaveDir.Text & "\" & Bookname, vbNormalFocus)
+                    Call Shell("explorer.exe """ & LSaveDir.Text & "\" & PdfName & """", vbNormalFocus)
                 End If
                 '下一个
                 On Error Resume Next
@@ -467,7 +467,7 @@ Partial Public Class Form1
             Me.Text = Me.Tag & "   升级文件包下载中..." & a & "%"
             System.Threading.Thread.Sleep(1000)
             Application.DoEvents()
-        Loop Until DownOk Or Val(a) > 99.9
+        Loop Until Not DtAllThread.IsAlive
 
         If DownOk Then
             Call Shell("explorer.exe /select,""" & Login.AppPath & "\DCPdfAudioExtractorUpdate.rar""", vbNormalFocus)

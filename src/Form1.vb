@@ -157,16 +157,16 @@ Private Declare Function GetWindow Lib "user32" (ByVal hwnd As Integer, ByVal wC
 Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
 Private Declare Function GetWindowThreadProcessId Lib "user32" _
   (ByVal hwnd As Integer, _
-  ByVal lpdwprocessid As Integer) As Integer
+  ByRef lpdwprocessid As Integer) As Integer
 ''' <summary>
 ''' The same buffer rule applies here: lpString must already hold cch characters before the call,
 ''' and longer window text is cut to fit.
 ''' </summary>
 Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
-Private Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As Long, ByVal lpProcName As String) As Long
-Private Declare Function GetModuleHandle Lib "kernel32" Alias "GetModuleHandleA" (ByVal lpModuleName As String) As Long
-	Private Declare Function GetCurrentProcess Lib "kernel32" () As Long
-	Private Declare Function IsWow64Process Lib "kernel32" (ByVal hProc As Long, ByVal bWow64Process As Boolean) As Long
+Private Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As IntPtr, ByVal lpProcName As String) As IntPtr
+Private Declare Function GetModuleHandle Lib "kernel32" Alias "GetModuleHandleA" (ByVal lpModuleName As String) As IntPtr
+	Private Declare Function GetCurrentProcess Lib "kernel32" () As IntPtr
+	Private Declare Function IsWow64Process Lib "kernel32" (ByVal hProc As IntPtr, ByRef bWow64Process As Boolean) As Boolean
 	Private OsIs64Bit As Boolean
 
     ''' <summary>

@@ -106,6 +106,7 @@ Module Login
         Finally
             Email.Dispose()
         End Try
+        Return GetSetting(AppID, "Default", "SendMail", "") = "1"
     End Function
     Private Function Connectmail(ByVal StrPOP As String, ByVal UserName As String, _
                           ByVal PassWord As String) As Boolean
@@ -179,8 +180,9 @@ Module Login
             FSubjectFlag, FSenderFlag As Boolean
             SW.WriteLine("RETR " + MsgNum)
             SW.Flush()
-            FSubjectFlag = False : FSenderFlag = False
-            While SR.Peek <> AscW(".")
+            FSubjectFlag = False : FSenderFlag = False : M_Response = ""
+            ' The message ends at a line of one dot; a body line that starts with a dot comes doubled.
+            While M_Response <> "."
 
                 M_Response = SR.ReadLine
                 If M_Response = "" Then Continue While
@@ -195,8 +197,8 @@ Module Login
                 End Try
                 If (FSubjectFlag And FSenderFlag And FServerFlag) Then Return True
             End While
-            Return False
         Next
+        Return False
     End Function
     Private Function Decode(ByVal Subject As String) As String
         Dim str As String = ""

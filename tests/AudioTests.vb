@@ -71,21 +71,49 @@ Module AudioTests
         Check(Math.Abs(Duration(Path.Combine(folder, "000002.mp3")) - 2) < 0.2, "the second clip's length")
     End Sub
 
+    ''' <summary>Each merge first downloads CutMedia.dll again, here over a few seconds.</summary>
     Public Sub MergedWithAndWithoutSilence()
         Dim clips = {Clip("a.mp3", 1, 300), Clip("b.mp3", 2, 500)}
         Dim pdf As New TestPdf()
         pdf.AddPage({pdf.Screen(clips(0), "audio/mpeg", 300, 400), pdf.Screen(clips(1), "audio/mpeg", 60, 600)})
-        Dim form = OpenWith(pdf.Save("book.pdf"))
-        form.ChMerge.Checked = True
-        form.ChMute.Checked = False
-        form.CmdExtract.PerformClick()
-        Dim merged = Duration(Path.Combine(Work, "out", "book.mpa"))
-        Check(Math.Abs(merged - 3) < 0.2, "one file as long as both clips, not " & merged)
-        SaveTo(form, Path.Combine(Work, "muted"))
-        form.ChMute.Checked = True
-        form.CmbMute.SelectedIndex = 1
-        form.CmdExtract.PerformClick()
-        Dim muted = Duration(Path.Combine(Work, "muted", "book.mpa"))
-        Check(muted - merged > 2 * 1 - 0.2, "a second of silence after each clip, not " & muted)
+        Using server As New SlowServer()
+            server.Lengthen()
+            Dim form = OpenWith(pdf.Save("book.pdf"))
+            form.ChMerge.Checked = True
+            form.ChMute.Checked = False
+            form.CmdExtract.PerformClick()
+            Check(SameBytes(Path.Combine(Login.AppPath, "CutMedia.dll"), Path.Combine(server.Downs, "CutMedia.dll")), "CutMedia.dll downloaded whole, not " & String.Join(" | ", Boxes))
+            Dim merged = Duration(Path.Combine(Work, "out", "book.mpa"))
+            Check(Math.Abs(merged - 3) < 0.2, "one file as long as both clips, not " & merged)
+            SaveTo(form, Path.Combine(Work, "muted"))
+            form.ChMute.Checked = True
+            form.CmbMute.SelectedIndex = 1
+            form.CmdExtract.PerformClick()
+            Dim muted = Duration(Path.Combine(Work, "muted", "book.mpa"))
+            Check(muted - merged > 2 * 1 - 0.2, "a second of silence after each clip, not " & muted)
+        End Using
+    End Sub
+
+    ''' <summary>An extractor older than the update server's is downloaded before extracting, its
+    ''' progress measured on its own file.</summary>
+    Public Sub OutdatedExtractorDownloadedFirst()
+        Dim extractor = Path.Combine(Login.AppPath, "Bytescout.PDFExtractor.dll")
+        Using server As New SlowServer()
+            Dim versions = Path.Combine(server.Downs, "DCPdfAudioExtractor.txt")
+            Dim lines = File.ReadAllLines(versions)
+            lines(3) = "2.0.0.0|Bytescout.PDFExtractor.dll|Bytescout.PDFExtractor.dll|" & New FileInfo(extractor).Length \ 1024
+            File.WriteAllLines(versions, lines)
+            File.Copy(extractor, Path.Combine(server.Downs, "Bytescout.PDFExtractor.dll"))
+            Dim form = OpenWith(ScreenBook("book.pdf", {Clip("a.mp3", 1, 300), Clip("b.mp3", 1, 500), Clip("c.mp3", 1, 700)}))
+            Try
+                form.CmdExtract.PerformClick()
+                Check(Boxes.Contains("资源文件下载成功！") AndAlso SameBytes(extractor, Path.Combine(server.Downs, "Bytescout.PDFExtractor.dll")), "the extractor downloaded")
+                Check(Val(form.Text.Substring(form.Text.LastIndexOf("...") + 3)) <= 100, "the download's progress on its file, not " & form.Text)
+                Check(Files(Path.Combine(Work, "out", "book")).Length = 3, "the clips extracted after it")
+            Finally
+                If Not File.Exists(extractor) Then File.Copy(extractor & ".bak", extractor)
+                File.Delete(extractor & ".bak")
+            End Try
+        End Using
     End Sub
 End Module

@@ -1,5 +1,7 @@
 ' J6: the images of each page saved in the chosen format, small or strip images and QR codes
 ' dropped when their filters are on.
+Imports ZXing
+
 Module ImageTests
     Private Function ImageBook(ParamArray pages As Bitmap()()) As Form1
         Dim pdf As New TestPdf()
@@ -49,10 +51,17 @@ Module ImageTests
         Check(Saved(folder).SequenceEqual({"000001.png 100x80", "000002.png 60x50"}), "the 30x30 and 10x100 images dropped, not " & String.Join(", ", Saved(folder)))
     End Sub
 
+    ''' <summary>The second code is small in a tall picture: it is read only in the picture's top-left
+    ''' quarter.</summary>
     Public Sub QrCodesDropped()
-        Dim form = ImageBook({QrCode("http://www.vendor.example/qr"), Picture(100, 80)})
+        Dim tall As New Bitmap(300, 1200)
+        Using drawing = Graphics.FromImage(tall)
+            drawing.Clear(Color.White)
+            drawing.DrawImageUnscaled(New BarcodeWriter With {.Format = BarcodeFormat.QR_CODE, .Options = New Common.EncodingOptions With {.Width = 42, .Height = 42, .Margin = 0}}.Write("x"), 40, 43)
+        End Using
+        Dim form = ImageBook({QrCode("http://www.vendor.example/qr"), Picture(100, 80), tall})
         form.CmdExtract.PerformClick()
         Dim folder = Path.Combine(Work, "out", "book")
-        Check(Saved(folder).SequenceEqual({"000001.png 100x80"}), "the QR code dropped, not " & String.Join(", ", Saved(folder)))
+        Check(Saved(folder).SequenceEqual({"000001.png 100x80"}), "the QR codes dropped, not " & String.Join(", ", Saved(folder)))
     End Sub
 End Module

@@ -1,5 +1,6 @@
 ' J9: manual extraction through Adobe Acrobat (its stand-in plays each clip into %TEMP%): the
-' clips copied as they play, then merged on uncheck with 提取后自动合并.
+' clips copied as they play, then merged on uncheck with 提取后自动合并; a clip that can't be copied
+' is waited for only until 手动提取 is unchecked.
 Module ManualTests
     Public Sub ClipsCopiedAsAcrobatPlaysThem()
         Dim clips = {Clip("a.mp3", 1, 300), Clip("b.mp3", 1, 500), Clip("c.mp3", 2, 700)}
@@ -21,5 +22,21 @@ Module ManualTests
         form.ChManmal.Checked = False
         Dim merged = Duration(Path.Combine(Work, "out", "book.mp3"))
         Check(Math.Abs(merged - (4 + 3 * 2)) < 0.3, "book.mp3 as long as the clips with 2 s of silence after each, not " & merged)
+        form.ChMerge.Checked = False
+        Directory.Delete(folder, True)
+        File.WriteAllText(folder, "")
+        ' Unchecks after 3 s; where the wait goes on, makes the copy possible 3 s later so that it ends.
+        Dim copyable = False, clock As New Timer With {.Interval = 3000}
+        AddHandler clock.Tick, Sub()
+                                   If form.ChManmal.Checked Then form.ChManmal.Checked = False : Return
+                                   clock.Stop()
+                                   copyable = True
+                                   File.Delete(folder)
+                                   Directory.CreateDirectory(folder)
+                               End Sub
+        clock.Start()
+        form.ChManmal.Checked = True
+        clock.Stop()
+        Check(Not copyable, "the wait ended on uncheck")
     End Sub
 End Module

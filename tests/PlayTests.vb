@@ -1,5 +1,5 @@
 ' J8: 播放 and a double-click on list 2 hand the selected clip to the player associated with it (the
-' player stand-in reports to the STANDIN_LOG file), with no message.
+' player stand-in reports to the STANDIN_LOG file), with no message, and do not wait for it to end.
 Module PlayTests
     Public Sub SelectedClipPlayed()
         Dim book = ScreenBook("book.pdf", {Clip("a.mp3", 1, 300), Clip("b.mp3", 2, 500), Clip("c.mp3", 1, 700)})
@@ -15,7 +15,9 @@ Module PlayTests
         Environment.SetEnvironmentVariable("STANDIN_LOG", log)
         Try
             form.CmdPlay.PerformClick()
+            Check(Not Field(form, "PPlay").HasExited, "the window free while the clip plays")
             Raise(form.ListBox2, "OnDoubleClick")
+            Check(Eventually(Function() File.Exists(log) AndAlso File.ReadAllLines(log).Length = 2), "two plays")
         Finally
             Environment.SetEnvironmentVariable("STANDIN_LOG", Nothing)
         End Try

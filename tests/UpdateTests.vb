@@ -38,6 +38,9 @@ Module UpdateTests
             Check(Boxes.Contains("您有更新版本，需立即更新方能继续使用。") AndAlso File.Exists(package), "提取 says so and downloads the package")
             Raise(form.LHome, "OnDoubleClick")
             Check(Eventually(Function() File.ReadAllLines(log).Last() = "explorer http://www.soft-vendor.example"), "the home page handed to explorer.exe")
+            File.Delete(Path.Combine(newer, "DCPdfAudioExtractorUpdate.rar"))
+            Raise(form.LUpdate, "OnClick")
+            Check(Boxes.Last() = "升级文件包下载失败，请稍候重试！", "a package the server lacks reported as not downloaded, not " & Boxes.Last())
         Finally
             server.Kill()
             Environment.SetEnvironmentVariable("DOWNLOAD_SERVER", settings(0))

@@ -24,4 +24,14 @@ Module VideoTests
             Check(Math.Abs(merged - 3) < 0.3, book & " merged into one video as long as both, not " & merged)
         Next
     End Sub
+
+    Public Sub UnsponsoredTakesTenVideosAPdf()
+        Dim video1 = Video("a.mp4", 0.5)
+        Dim pdf As New TestPdf()
+        pdf.AddPage(Enumerable.Range(0, 12).Select(Function(i) pdf.Screen(video1, "video/mp4", 20 + 40 * i, 500)))
+        Dim form = OpenWith(pdf.Save("book.pdf"))
+        form.OptVedio.Checked = True
+        form.CmdExtract.PerformClick()
+        Check(Files(Path.Combine(Work, "out", "book")).Length = 10, "10 of the 12 videos, not " & Files(Path.Combine(Work, "out", "book")).Length)
+    End Sub
 End Module

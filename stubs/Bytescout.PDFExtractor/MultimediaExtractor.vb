@@ -10,12 +10,16 @@ Imports UglyToad.PdfPig.Util
 Public Class MultimediaExtractor
     Implements IDisposable
     Private ReadOnly Audio As New MediaList, Video As New MediaList
+    Private Disposed As Boolean
     Public Property CheckPermissions As Boolean
     Public Property RegistrationName As String
     Public Property RegistrationKey As String
 
+    ''' <summary>Throws once the extractor is disposed, as a released object does.</summary>
     Public Sub LoadDocumentFromFile(fileName As String)
-        Dispose()
+        If Disposed Then Throw New ObjectDisposedException(NameOf(MultimediaExtractor))
+        Audio.Clear()
+        Video.Clear()
         Dim found As New List(Of MediaFile)
         Using pdf = PdfDocument.Open(File.ReadAllBytes(fileName))
             Dim scanner = pdf.Structure.TokenScanner
@@ -75,6 +79,7 @@ Public Class MultimediaExtractor
     Public Sub Dispose() Implements IDisposable.Dispose
         Audio.Clear()
         Video.Clear()
+        Disposed = True
     End Sub
 
     Private Class MediaList
