@@ -239,8 +239,8 @@ Partial Public Class Form1
     '
     Private Sub CmdAddPdfFiles_Click(sender As Object, e As System.EventArgs) Handles CmdAddPdfFiles.Click
         On Error Resume Next
-        FileOpen.ShowDialog()
-        If Err.Number = 0 And FileOpen.FileName <> "" And FileOpen.FileNames.ToString <> "" Then
+        Dim Rst As DialogResult = FileOpen.ShowDialog()
+        If Err.Number = 0 And Rst = DialogResult.OK And FileOpen.FileName <> "" And FileOpen.FileNames.ToString <> "" Then
             CmdAddPdfFiles.Enabled = False
             CmdExtract.Enabled = False
             Dim SelectedFiles() As String = FileOpen.FileNames

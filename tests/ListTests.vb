@@ -1,4 +1,5 @@
-' J2: the PDF list: added through the dialog and counted, selected entries removed, cleared.
+' J2: the PDF list: added through the dialog (nothing on Cancel) and counted, selected entries removed,
+' cleared.
 Module ListTests
     Public Sub AddDeleteAndClear()
         For Each name In {"a", "b", "c"}
@@ -8,6 +9,9 @@ Module ListTests
         AddPdfs(form, Path.Combine(Work, "a.pdf"), Path.Combine(Work, "b.pdf"))
         AddPdfs(form, Path.Combine(Work, "c.pdf"))
         Check(form.ListBox1.Items.Count = 3 AndAlso form.Stb.Text = "文件数：3" AndAlso Boxes.Contains("有声PDF文件添加完毕！"), "three PDFs listed and counted")
+        Choice = Nothing
+        form.CmdAddPdfFiles.PerformClick()
+        Check(form.ListBox1.Items.Count = 3, "nothing added on Cancel")
         form.ListBox1.ClearSelected()
         form.ListBox1.SelectedIndex = 1
         form.CmdDel.PerformClick()
