@@ -19,7 +19,7 @@ Partial Public Class Form1
             Shell("explorer.exe https://www.microsoft.com/en-us/download/details.aspx?id=17851", vbNormalFocus)
             DLNet = True
             Dim DNthread As Thread = New Thread(AddressOf DownLoadFilesDll)
-            DownOk = False : DNthread.Start()
+            DNthread.Start()
             Dim DLPercent
             Do
                 On Error Resume Next
@@ -61,7 +61,7 @@ Partial Public Class Form1
                 Kill(AppPath & "\Aspose.pdf.dll")
                 InstallPack = True
                 Dim DoFiles As Thread = New Thread(AddressOf DownLoadFilesDll)
-                DownOk = False : DoFiles.Start()
+                DoFiles.Start()
                 Dim DLPercent
                 Do
                     On Error Resume Next
@@ -89,7 +89,7 @@ Partial Public Class Form1
                 ServDllUrl = ServByteDllUrl : LocDllFile = LocByteDllFile
                 InstallPack = True
                 Dim DoFiles As Thread = New Thread(AddressOf DownLoadFilesDll)
-                DownOk = False : DoFiles.Start()
+                DoFiles.Start()
                 Dim DLPercent
                 Do
                     On Error Resume Next

@@ -1,7 +1,5 @@
 ' J6: the images of each page saved in the chosen format, small or strip images and QR codes
 ' dropped when their filters are on.
-Imports ZXing
-
 Module ImageTests
     Private Function ImageBook(ParamArray pages As Bitmap()()) As Form1
         Dim pdf As New TestPdf()
@@ -57,7 +55,7 @@ Module ImageTests
         Dim tall As New Bitmap(300, 1200)
         Using drawing = Graphics.FromImage(tall)
             drawing.Clear(Color.White)
-            drawing.DrawImageUnscaled(New BarcodeWriter With {.Format = BarcodeFormat.QR_CODE, .Options = New Common.EncodingOptions With {.Width = 42, .Height = 42, .Margin = 0}}.Write("x"), 40, 43)
+            drawing.DrawImageUnscaled(QrCode("x", 42, 0), 40, 43)
         End Using
         Dim form = ImageBook({QrCode("http://www.vendor.example/qr"), Picture(100, 80), tall})
         form.CmdExtract.PerformClick()

@@ -49,8 +49,9 @@ Module Media
         Return image
     End Function
 
-    Function QrCode(text As String) As Bitmap
-        Return New BarcodeWriter With {.Format = BarcodeFormat.QR_CODE, .Options = New Common.EncodingOptions With {.Width = 120, .Height = 120}}.Write(text)
+    ''' <summary>A QR code of size x size pixels, with a quiet zone of margin modules.</summary>
+    Function QrCode(text As String, Optional size As Integer = 120, Optional margin As Integer = 4) As Bitmap
+        Return New BarcodeWriter With {.Format = BarcodeFormat.QR_CODE, .Options = New Common.EncodingOptions With {.Width = size, .Height = size, .Margin = margin}}.Write(text)
     End Function
 
     Function SameBytes(a As String, b As String) As Boolean
